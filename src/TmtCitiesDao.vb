@@ -26,8 +26,8 @@ Public Class TmtCitiesDao
                         plants.PLT_DELETED = "N" AndAlso
                         o.CIT_STATE = "A" AndAlso
                         (o.CIT_STATE = State OrElse String.IsNullOrEmpty(State))
-                    Order By o.CIT_NAME.ToLower
                         Select o Distinct
+                    Order By o.CIT_NAME.ToLower
             Return query.ToList
         Catch ex As Exception
             Throw ex
