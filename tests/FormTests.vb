@@ -40,7 +40,6 @@ Public Class FormTests
 
     <Fact> Sub UnreachableNodeListShowsTheError()
         NodesFile = "http://127.0.0.1:9/NodesDesktop.xml"
-        Answer("OK")
         Using f = ShowOptions()
             Assert.Equal("Error", Answered)
             Assert.Equal(0, f.cmbNodes.Items.Count)
@@ -53,16 +52,16 @@ Public Class FormTests
         File.Delete(AppConfigFile)
         Using f = ShowOptions()
             f.cmbNodes.SelectedIndex = 1
-            Answer("No")
+            AnswerWith = "No"
             f.BtnSave.PerformClick()
             Assert.Equal("Confirmación", Answered)
             Assert.False(File.Exists(AppConfigFile))
-            Answer("Yes")
+            AnswerWith = "Yes"
             f.BtnSave.PerformClick()
             Assert.ThrowsAny(Of Xml.XmlException)(Function() XDocument.Load(AppConfigFile))
             Assert.Equal("http://pruebas/", New ServiceMain().GetCurrentRepositoyUrl())
             f.cmbNodes.SelectedIndex = 0
-            Answer("Yes")
+            AnswerWith = "Yes"
             f.BtnSave.PerformClick()
         End Using
         File.Delete(AppConfigFile)
@@ -72,7 +71,6 @@ Public Class FormTests
         File.Delete(AppConfigFile)
         Using f = ShowOptions()
             f.cmbNodes.SelectedIndex = -1
-            Answer("OK")
             f.BtnSave.PerformClick()
             Assert.Equal("Aviso", Answered)
             Assert.False(File.Exists(AppConfigFile))

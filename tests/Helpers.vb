@@ -1,11 +1,30 @@
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' Each test starts on the node of the settings, as the program's start does.
+''' Each test starts on the node of the settings, as the program's start does, and every modal
+''' dialog is answered as a user would: OK, or AnswerWith on a question. Answered then holds the
+''' caption of the last one.
 ''' </summary>
 Public MustInherit Class NodeTests
+    Implements IDisposable
+
+    Protected Answered, AnswerWith As String
+    ReadOnly Answering As New Timer With {.Interval = 100, .Enabled = True}
+
     Sub New()
         LoadConnection(True)
+        AddHandler Answering.Tick, Sub()
+                                       For Each f In Application.OpenForms.Cast(Of Form).Where(Function(o) o.Modal).ToList
+                                           For Each b In f.Controls.OfType(Of Button).Where(Function(o) o.Text = "OK" OrElse o.Text = AnswerWith).ToList
+                                               Answered = f.Text
+                                               b.PerformClick()
+                                           Next
+                                       Next
+                                   End Sub
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Answering.Dispose()
     End Sub
 
     Shared Sub Exec(Sql As String, Optional Value As String = Nothing)
@@ -14,26 +33,5 @@ Public MustInherit Class NodeTests
             c.Open()
             Command.ExecuteNonQuery()
         End Using
-    End Sub
-
-    ''' <summary>
-    ''' Presses the button named Button on the next modal dialog, as a user would; Answered
-    ''' then holds the dialog's caption.
-    ''' </summary>
-    Protected Answered As String
-
-    Protected Sub Answer(Button As String)
-        Answered = Nothing
-        Dim t As New Timer With {.Interval = 100, .Enabled = True}
-        AddHandler t.Tick, Sub()
-                               For Each f In Application.OpenForms.Cast(Of Form).Where(Function(o) o.Modal).ToList
-                                   For Each b In f.Controls.OfType(Of Button).Where(Function(o) o.Text = Button)
-                                       t.Dispose()
-                                       Answered = f.Text
-                                       b.PerformClick()
-                                       Return
-                                   Next
-                               Next
-                           End Sub
     End Sub
 End Class
