@@ -27,7 +27,8 @@ if [ -z "$DISPLAY" ]; then
 fi
 export MONO_IOMAP=all
 if [ "$1" = test ]; then
-  export XDG_CONFIG_HOME=$D/config # the tests' saved settings stay apart from the user's
+  export XDG_CONFIG_HOME=$D/config # the tests start with no saved settings, apart from the user's
+  rm -rf $D/config/BelnoZo
   dotnet build tests
   cd tests/bin/Debug/net48 && mono xunit.console.exe BelnoZo.Tests.dll
 else

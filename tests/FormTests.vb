@@ -51,20 +51,27 @@ Public Class FormTests
         Exec("CREATE OR REPLACE TABLE belnozo_pruebas.TRP_REPOSITORIES SELECT 1 REP_ID, @v REP_URL, 'S' REP_CURRENT", "http://pruebas/")
         File.Delete(AppConfigFile)
         Using f = ShowOptions()
-            f.cmbNodes.SelectedIndex = 1
-            AnswerWith = "No"
-            f.BtnSave.PerformClick()
-            Assert.Equal("Confirmación", Answered)
-            Assert.False(File.Exists(AppConfigFile))
-            AnswerWith = "Yes"
-            f.BtnSave.PerformClick()
-            Assert.ThrowsAny(Of Xml.XmlException)(Function() XDocument.Load(AppConfigFile))
-            Assert.Equal("http://pruebas/", New ServiceMain().GetCurrentRepositoyUrl())
-            f.cmbNodes.SelectedIndex = 0
-            AnswerWith = "Yes"
-            f.BtnSave.PerformClick()
+            Try
+                f.cmbNodes.SelectedIndex = 1
+                AnswerWith = "No"
+                f.BtnSave.PerformClick()
+                Assert.Equal("Confirmación", Answered)
+                Assert.False(File.Exists(AppConfigFile))
+                AnswerWith = "Yes"
+                f.BtnSave.PerformClick()
+                Assert.ThrowsAny(Of Xml.XmlException)(Function() XDocument.Load(AppConfigFile))
+                Assert.Equal("http://pruebas/", New ServiceMain().GetCurrentRepositoyUrl())
+                ' A new start reads the saved node over the defaults.
+                AppConfiguration.Settings("NodeServiceName") = "belnozo"
+                LoadConnection(True)
+                Assert.Equal("http://pruebas/", New ServiceMain().GetCurrentRepositoyUrl())
+            Finally
+                f.cmbNodes.SelectedIndex = 0
+                AnswerWith = "Yes"
+                f.BtnSave.PerformClick()
+                File.Delete(AppConfigFile)
+            End Try
         End Using
-        File.Delete(AppConfigFile)
     End Sub
 
     <Fact> Sub SaveWithNoNodeChosenAlertsAndWritesNothing()
