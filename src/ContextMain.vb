@@ -1,7 +1,3 @@
-Imports System.Data.Entity
-Imports System.Data.Entity.ModelConfiguration.Conventions
-Imports System.ComponentModel.DataAnnotations.Schema
-
 ''' <summary>
 ''' The database of the node chosen in the settings; LoadConnection sets ConnectionString.
 ''' </summary>

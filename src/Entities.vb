@@ -29,7 +29,6 @@ End Class
 
 Public Class TMT_MENU_ITEMS
     Public Property MNU_ID As Long
-    Public Property MNU_NAME As String
     Public Property MNU_DELETED As String
 End Class
 

@@ -55,7 +55,7 @@ Public Class ServiceMainTests
     End Sub
 
     <Fact> Sub ListsLeaveOutDeletedAndOtherOwnersAndDepots()
-        Assert.Equal({"Opciones", "Actualizaciones"}, Service.TmtMenuItemsGetList().Select(Function(o) o.MNU_NAME))
+        Assert.Equal({1L, 2L}, Service.TmtMenuItemsGetList().Select(Function(o) o.MNU_ID))
         Assert.Equal({"UPDATES"}, Service.TscResourcesByUserList("operador"))
         Assert.Equal({1L}, Service.GetListUsersRating(1, 1).Select(Function(o) o.URA_ID))
         Assert.Equal({1L}, Service.GetListTasksRating(1, 1).Select(Function(o) o.TRA_ID))

@@ -1,10 +1,6 @@
 ' Stand-in for the separate updater AutoUpdate.exe. Arguments: "Program.exe|<repository>|<manifest>|<user>".
 ' Downloads every file that the manifest's INSTALLDIR tree lists from the repository into this
 ' folder, then starts the program again.
-Imports System.IO
-Imports System.Net
-Imports System.Xml
-
 Module AutoUpdate
     Dim Repository As String
     Dim Client As New WebClient
