@@ -19,6 +19,7 @@ Public Class TMT_OWNERS
     Public Property OWN_NAME As String
     Public Property OWN_STATE As String
     Public Property OWN_DELETED As String
+    Public Property OWN_DEPOT_ID As Long
 End Class
 
 Public Class TMT_TERMINALS

@@ -43,11 +43,13 @@ Public Class OptionsFrm
     ''' errors raised outside this method.
     ''' </summary>
     Public Sub Initialize()
+        Dim Decrypted As Boolean = False
         Try
             GetInfoNodesHttp()
             ' The node list is stored protected. It is made readable before ReadXml parses it and
-            ' protected again at the end of the method.
+            ' protected again in Finally, also when reading it fails.
             DecryptFile(System.IO.Directory.GetCurrentDirectory() & "\" & NodesInfo, System.IO.Directory.GetCurrentDirectory() & "\" & NodesInfo + "_Mod")
+            Decrypted = True
 
 
             Dim filePath As String = System.IO.Directory.GetCurrentDirectory() & "\" & NodesInfo
@@ -64,10 +66,10 @@ Public Class OptionsFrm
             ' that no row matches leaves no node chosen.
             cmbNodes.SelectedValue = AppConfiguration.Settings("NodeName").Trim()
 
-            EncryptFile(System.IO.Directory.GetCurrentDirectory() & "\" & NodesInfo, System.IO.Directory.GetCurrentDirectory() & "\" & NodesInfo + "_Mod")
-
         Catch ex As Exception
             CCLControls.CCLUtilidades.ShowError(ex.Message)
+        Finally
+            If Decrypted Then EncryptFile(System.IO.Directory.GetCurrentDirectory() & "\" & NodesInfo, System.IO.Directory.GetCurrentDirectory() & "\" & NodesInfo + "_Mod")
         End Try
 
     End Sub
@@ -133,16 +135,16 @@ Public Class OptionsFrm
                             outFile.WriteLine("<add key=" & ChrW(appCode) & "NodesFile" & ChrW(appCode) & " value=" & ChrW(appCode) & NodesFile & ChrW(appCode) & "/>")
                             outFile.WriteLine("<add key=" & ChrW(appCode) & "MetadataEntityFile" & ChrW(appCode) & " value=" & ChrW(appCode) & NodeMetadataEntityFile & ChrW(appCode) & "/>")
 
-                            outFile.WriteLine("<add key=" + ChrW(appCode) & "NodeCode" + ChrW(appCode) & " value=" & ChrW(appCode) & row("NodeCode").ToString.Trim & ChrW(appCode) & "/>")
-                            outFile.WriteLine("<add key=" + ChrW(appCode) & "NodeName" + ChrW(appCode) & " value=" & ChrW(appCode) & row("NodeName").ToString.Trim & ChrW(appCode) & "/>")
-                            outFile.WriteLine("<add key=" + ChrW(appCode) & "NodeProtocol" + ChrW(appCode) & " value=" & ChrW(appCode) & row("NodeProtocol").ToString.Trim & ChrW(appCode) & "/>")
-                            outFile.WriteLine("<add key=" + ChrW(appCode) & "NodeHost" + ChrW(appCode) & " value=" & ChrW(appCode) & row("NodeHost").ToString.Trim & ChrW(appCode) & "/>")
-                            outFile.WriteLine("<add key=" + ChrW(appCode) & "NodePort" + ChrW(appCode) & " value=" & ChrW(appCode) & row("NodePort").ToString.Trim & ChrW(appCode) & "/>")
-                            outFile.WriteLine("<add key=" + ChrW(appCode) & "NodeServer" + ChrW(appCode) & " value=" & ChrW(appCode) & row("NodeServer").ToString.Trim & ChrW(appCode) & "/>")
-                            outFile.WriteLine("<add key=" + ChrW(appCode) & "NodeServiceName" + ChrW(appCode) & " value=" & ChrW(appCode) & row("NodeServiceName").ToString.Trim & ChrW(appCode) & "/>")
-                            outFile.WriteLine("<add key=" + ChrW(appCode) & "NodeSid" + ChrW(appCode) & " value=" & ChrW(appCode) & row("NodeSid").ToString.Trim & ChrW(appCode) & "/>")
-                            outFile.WriteLine("<add key=" + ChrW(appCode) & "NodeUserName" + ChrW(appCode) & " value=" & ChrW(appCode) & row("NodeUserName").ToString.Trim & ChrW(appCode) & "/>")
-                            outFile.WriteLine("<add key=" + ChrW(appCode) & "NodePassword" + ChrW(appCode) & " value=" & ChrW(appCode) & row("NodePassword").ToString.Trim & ChrW(appCode) & "/>")
+                            outFile.WriteLine("<add key=" + ChrW(appCode) & "NodeCode" + ChrW(appCode) & " value=" & ChrW(appCode) & Security.SecurityElement.Escape(row("NodeCode").ToString.Trim) & ChrW(appCode) & "/>")
+                            outFile.WriteLine("<add key=" + ChrW(appCode) & "NodeName" + ChrW(appCode) & " value=" & ChrW(appCode) & Security.SecurityElement.Escape(row("NodeName").ToString.Trim) & ChrW(appCode) & "/>")
+                            outFile.WriteLine("<add key=" + ChrW(appCode) & "NodeProtocol" + ChrW(appCode) & " value=" & ChrW(appCode) & Security.SecurityElement.Escape(row("NodeProtocol").ToString.Trim) & ChrW(appCode) & "/>")
+                            outFile.WriteLine("<add key=" + ChrW(appCode) & "NodeHost" + ChrW(appCode) & " value=" & ChrW(appCode) & Security.SecurityElement.Escape(row("NodeHost").ToString.Trim) & ChrW(appCode) & "/>")
+                            outFile.WriteLine("<add key=" + ChrW(appCode) & "NodePort" + ChrW(appCode) & " value=" & ChrW(appCode) & Security.SecurityElement.Escape(row("NodePort").ToString.Trim) & ChrW(appCode) & "/>")
+                            outFile.WriteLine("<add key=" + ChrW(appCode) & "NodeServer" + ChrW(appCode) & " value=" & ChrW(appCode) & Security.SecurityElement.Escape(row("NodeServer").ToString.Trim) & ChrW(appCode) & "/>")
+                            outFile.WriteLine("<add key=" + ChrW(appCode) & "NodeServiceName" + ChrW(appCode) & " value=" & ChrW(appCode) & Security.SecurityElement.Escape(row("NodeServiceName").ToString.Trim) & ChrW(appCode) & "/>")
+                            outFile.WriteLine("<add key=" + ChrW(appCode) & "NodeSid" + ChrW(appCode) & " value=" & ChrW(appCode) & Security.SecurityElement.Escape(row("NodeSid").ToString.Trim) & ChrW(appCode) & "/>")
+                            outFile.WriteLine("<add key=" + ChrW(appCode) & "NodeUserName" + ChrW(appCode) & " value=" & ChrW(appCode) & Security.SecurityElement.Escape(row("NodeUserName").ToString.Trim) & ChrW(appCode) & "/>")
+                            outFile.WriteLine("<add key=" + ChrW(appCode) & "NodePassword" + ChrW(appCode) & " value=" & ChrW(appCode) & Security.SecurityElement.Escape(row("NodePassword").ToString.Trim) & ChrW(appCode) & "/>")
 
                             outFile.WriteLine("</appSettings>")
                             outFile.WriteLine("</configuration>")

@@ -13,7 +13,7 @@ Public Function GetListByDepot(DepotId As Long, Optional State As String = Nothi
 Try
 ' Sorting by the lowercased name makes the order case-insensitive.
 Dim sql = From o In Context.TMT_OWNERS
-		  Where o.OWN_DELETED = "N" AndAlso
+		  Where o.OWN_DELETED = "N" AndAlso o.OWN_DEPOT_ID = DepotId AndAlso
 					(o.OWN_STATE = State OrElse State Is Nothing)
 		  Order By o.OWN_NAME.ToLower
 		  Select o

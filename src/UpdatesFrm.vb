@@ -53,8 +53,9 @@ Partial Public Class UpdatesFrm
                 Environment.Exit(1)
             End If
 
-            Dim wc As New Net.WebClient
-            wc.DownloadFile(RemoteUri + ManifestFile, ManifestFile)
+            Using wc As New Net.WebClient
+                wc.DownloadFile(RemoteUri + ManifestFile, Application.StartupPath & "\" & ManifestFile)
+            End Using
 
             Dim xmlDoc As New XmlDocument
             xmlDoc.Load(Application.StartupPath & "\" & ManifestFile)
@@ -65,6 +66,7 @@ Partial Public Class UpdatesFrm
             Next xNode
         Catch ex As Exception
             Debug.WriteLine(ex.Message)
+            Throw
         End Try
     End Sub
 
@@ -72,6 +74,13 @@ Partial Public Class UpdatesFrm
     Private Sub BackgroundWorker1_RunWorkerCompleted(ByVal sender As System.Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
         Try
             Cursor = Cursors.Default
+            ' A failed check is shown as such, not as "no updates".
+            If e.Error IsNot Nothing Then
+                LblProcess.Text = Util.GetResxMessage("UpdateFrmErrorQueryingUpdates")
+                MessageBox.Show(LblProcess.Text & vbLf + e.Error.Message,
+                Util.GetResxMessage("AppMessage"), MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
+                Return
+            End If
             Using rsxr As New System.Resources.ResXResourceSet(My.Resources.langFile)
                 If nUpdates = 0 Then
                     LblProcess.Text = rsxr.GetString("UpdatesFrmNoUpdatesAvailable")

@@ -34,7 +34,12 @@ Public Class FormTests
             Assert.Equal(1, f.cmbNodes.SelectedIndex)
         End Using
         AppConfiguration.Settings("NodeName") = "Nodo local"
-        ' The node list is kept protected in the working folder.
+        ' The node list is kept protected in the working folder, also when reading it fails.
+        Assert.ThrowsAny(Of Xml.XmlException)(Function() XDocument.Load(NodesInfo))
+        AppConfiguration.Settings.Remove("NodeName")
+        ShowOptions().Dispose()
+        AppConfiguration.Settings("NodeName") = "Nodo local"
+        Assert.Equal("Error", Answered)
         Assert.ThrowsAny(Of Xml.XmlException)(Function() XDocument.Load(NodesInfo))
     End Sub
 
@@ -61,7 +66,7 @@ Public Class FormTests
                 f.BtnSave.PerformClick()
                 Assert.ThrowsAny(Of Xml.XmlException)(Function() XDocument.Load(AppConfigFile))
                 Assert.Equal("http://pruebas/", New ServiceMain().GetCurrentRepositoyUrl())
-                ' A new start reads the saved node over the defaults.
+                ' A new start reads the saved node over the defaults (its NodeSid holds &, < and quotes).
                 AppConfiguration.Settings("NodeServiceName") = "belnozo"
                 LoadConnection(True)
                 Assert.Equal("http://pruebas/", New ServiceMain().GetCurrentRepositoyUrl())
@@ -101,8 +106,11 @@ Public Class FormTests
                     End Function
         Dim Old = "2000-01-01 00:00:00"
         Exec("UPDATE TRP_REPOSITORIES SET REP_URL = @v", "file://" & Repo)
+        ' Started from another working folder.
+        Directory.SetCurrentDirectory(Path.GetTempPath())
         Try
-            Assert.Equal("No hay actualizaciones disponibles.", Check(Nothing))
+            Assert.Equal("Error al consultar las actualizaciones.", Check(Nothing))
+            Assert.Equal("BelnoZo", Answered)
             Assert.Equal("No hay actualizaciones disponibles.", Check(<INSTALLDIR><f name="BelnoZo.exe" version="1.0.0.0" lastmodified=<%= Old %>/></INSTALLDIR>))
             Assert.Equal("Hay una actualización disponible. Instalar", Check(<INSTALLDIR><f name="Falta.txt" version="" lastmodified=<%= Old %>/></INSTALLDIR>))
             Assert.Equal("Hay 3 actualizaciones disponibles. Instalar", Check(
@@ -112,6 +120,7 @@ Public Class FormTests
                     <f name="BelnoZo.exe.config" version="" lastmodified="2100-01-01 00:00:00"/>
                 </INSTALLDIR>))
         Finally
+            Directory.SetCurrentDirectory(Application.StartupPath)
             Exec("UPDATE TRP_REPOSITORIES SET REP_URL = @v", "http://127.0.0.1:8089/")
         End Try
     End Sub
