@@ -74,7 +74,7 @@ Public Class OptionsFrm
 
     End Sub
 
-    Private Sub IndicadorTareasFrm_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub OptionsFrm_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         Try
 
             Initialize()
