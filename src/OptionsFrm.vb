@@ -121,30 +121,27 @@ Public Class OptionsFrm
                         ' Any earlier file is removed so the new one is written from scratch.
                         If System.IO.File.Exists(AppConfigFile) Then System.IO.File.Delete(AppConfigFile)
 
-                        ' ChrW(34) is the double-quote character, used to quote the XML attribute
-                        ' values.
-                        Dim appCode As Integer = 34
                         Using outFile As New StreamWriter(AppConfigFile)
-                            outFile.WriteLine("<?xml version=" & ChrW(appCode) & "1.0" & ChrW(appCode) & " encoding=" & ChrW(appCode) & "utf-8" & ChrW(appCode) & " ?>")
+                            outFile.WriteLine("<?xml version=" & ControlChars.Quote & "1.0" & ControlChars.Quote & " encoding=" & ControlChars.Quote & "utf-8" & ControlChars.Quote & " ?>")
                             outFile.WriteLine("<configuration>")
 
                             outFile.WriteLine("<appSettings>")
                             ' The three shared keys are written first, so every node's file
                             ' carries the same base settings.
-                            outFile.WriteLine("<add key=" + ChrW(appCode) & "AppSettingsKeyValidated" + ChrW(appCode) & " value=" & ChrW(appCode) & AppSettingsKeyValidated & ChrW(appCode) & "/>")
-                            outFile.WriteLine("<add key=" & ChrW(appCode) & "NodesFile" & ChrW(appCode) & " value=" & ChrW(appCode) & NodesFile & ChrW(appCode) & "/>")
-                            outFile.WriteLine("<add key=" & ChrW(appCode) & "MetadataEntityFile" & ChrW(appCode) & " value=" & ChrW(appCode) & NodeMetadataEntityFile & ChrW(appCode) & "/>")
+                            outFile.WriteLine("<add key=" + ControlChars.Quote & "AppSettingsKeyValidated" + ControlChars.Quote & " value=" & ControlChars.Quote & AppSettingsKeyValidated & ControlChars.Quote & "/>")
+                            outFile.WriteLine("<add key=" & ControlChars.Quote & "NodesFile" & ControlChars.Quote & " value=" & ControlChars.Quote & NodesFile & ControlChars.Quote & "/>")
+                            outFile.WriteLine("<add key=" & ControlChars.Quote & "MetadataEntityFile" & ControlChars.Quote & " value=" & ControlChars.Quote & NodeMetadataEntityFile & ControlChars.Quote & "/>")
 
-                            outFile.WriteLine("<add key=" + ChrW(appCode) & "NodeCode" + ChrW(appCode) & " value=" & ChrW(appCode) & Security.SecurityElement.Escape(row("NodeCode").ToString.Trim) & ChrW(appCode) & "/>")
-                            outFile.WriteLine("<add key=" + ChrW(appCode) & "NodeName" + ChrW(appCode) & " value=" & ChrW(appCode) & Security.SecurityElement.Escape(row("NodeName").ToString.Trim) & ChrW(appCode) & "/>")
-                            outFile.WriteLine("<add key=" + ChrW(appCode) & "NodeProtocol" + ChrW(appCode) & " value=" & ChrW(appCode) & Security.SecurityElement.Escape(row("NodeProtocol").ToString.Trim) & ChrW(appCode) & "/>")
-                            outFile.WriteLine("<add key=" + ChrW(appCode) & "NodeHost" + ChrW(appCode) & " value=" & ChrW(appCode) & Security.SecurityElement.Escape(row("NodeHost").ToString.Trim) & ChrW(appCode) & "/>")
-                            outFile.WriteLine("<add key=" + ChrW(appCode) & "NodePort" + ChrW(appCode) & " value=" & ChrW(appCode) & Security.SecurityElement.Escape(row("NodePort").ToString.Trim) & ChrW(appCode) & "/>")
-                            outFile.WriteLine("<add key=" + ChrW(appCode) & "NodeServer" + ChrW(appCode) & " value=" & ChrW(appCode) & Security.SecurityElement.Escape(row("NodeServer").ToString.Trim) & ChrW(appCode) & "/>")
-                            outFile.WriteLine("<add key=" + ChrW(appCode) & "NodeServiceName" + ChrW(appCode) & " value=" & ChrW(appCode) & Security.SecurityElement.Escape(row("NodeServiceName").ToString.Trim) & ChrW(appCode) & "/>")
-                            outFile.WriteLine("<add key=" + ChrW(appCode) & "NodeSid" + ChrW(appCode) & " value=" & ChrW(appCode) & Security.SecurityElement.Escape(row("NodeSid").ToString.Trim) & ChrW(appCode) & "/>")
-                            outFile.WriteLine("<add key=" + ChrW(appCode) & "NodeUserName" + ChrW(appCode) & " value=" & ChrW(appCode) & Security.SecurityElement.Escape(row("NodeUserName").ToString.Trim) & ChrW(appCode) & "/>")
-                            outFile.WriteLine("<add key=" + ChrW(appCode) & "NodePassword" + ChrW(appCode) & " value=" & ChrW(appCode) & Security.SecurityElement.Escape(row("NodePassword").ToString.Trim) & ChrW(appCode) & "/>")
+                            outFile.WriteLine("<add key=" + ControlChars.Quote & "NodeCode" + ControlChars.Quote & " value=" & ControlChars.Quote & Security.SecurityElement.Escape(row("NodeCode").ToString.Trim) & ControlChars.Quote & "/>")
+                            outFile.WriteLine("<add key=" + ControlChars.Quote & "NodeName" + ControlChars.Quote & " value=" & ControlChars.Quote & Security.SecurityElement.Escape(row("NodeName").ToString.Trim) & ControlChars.Quote & "/>")
+                            outFile.WriteLine("<add key=" + ControlChars.Quote & "NodeProtocol" + ControlChars.Quote & " value=" & ControlChars.Quote & Security.SecurityElement.Escape(row("NodeProtocol").ToString.Trim) & ControlChars.Quote & "/>")
+                            outFile.WriteLine("<add key=" + ControlChars.Quote & "NodeHost" + ControlChars.Quote & " value=" & ControlChars.Quote & Security.SecurityElement.Escape(row("NodeHost").ToString.Trim) & ControlChars.Quote & "/>")
+                            outFile.WriteLine("<add key=" + ControlChars.Quote & "NodePort" + ControlChars.Quote & " value=" & ControlChars.Quote & Security.SecurityElement.Escape(row("NodePort").ToString.Trim) & ControlChars.Quote & "/>")
+                            outFile.WriteLine("<add key=" + ControlChars.Quote & "NodeServer" + ControlChars.Quote & " value=" & ControlChars.Quote & Security.SecurityElement.Escape(row("NodeServer").ToString.Trim) & ControlChars.Quote & "/>")
+                            outFile.WriteLine("<add key=" + ControlChars.Quote & "NodeServiceName" + ControlChars.Quote & " value=" & ControlChars.Quote & Security.SecurityElement.Escape(row("NodeServiceName").ToString.Trim) & ControlChars.Quote & "/>")
+                            outFile.WriteLine("<add key=" + ControlChars.Quote & "NodeSid" + ControlChars.Quote & " value=" & ControlChars.Quote & Security.SecurityElement.Escape(row("NodeSid").ToString.Trim) & ControlChars.Quote & "/>")
+                            outFile.WriteLine("<add key=" + ControlChars.Quote & "NodeUserName" + ControlChars.Quote & " value=" & ControlChars.Quote & Security.SecurityElement.Escape(row("NodeUserName").ToString.Trim) & ControlChars.Quote & "/>")
+                            outFile.WriteLine("<add key=" + ControlChars.Quote & "NodePassword" + ControlChars.Quote & " value=" & ControlChars.Quote & Security.SecurityElement.Escape(row("NodePassword").ToString.Trim) & ControlChars.Quote & "/>")
 
                             outFile.WriteLine("</appSettings>")
                             outFile.WriteLine("</configuration>")
