@@ -17,8 +17,7 @@ Public Class TmtPlantsDao
 							(o.PLT_STATE = State OrElse State Is Nothing)
 					  Order By o.PLT_NAME.ToLower
 
-			Dim res = sql.ToList
-			Return res
+			Return sql.ToList
 
 		Catch ex As Exception
 			Throw
