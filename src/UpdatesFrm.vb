@@ -38,7 +38,6 @@ Partial Public Class UpdatesFrm
             ServiceMain = New ServiceMain
             CurrentRepositoyUrl = ServiceMain.GetCurrentRepositoyUrl()
 
-            Dim myProcessStartInfo As New ProcessStartInfo(Application.StartupPath & "\AutoUpdate.exe")
             Dim p_LoggedUser As String = "user"
             Dim par As String = Application.ProductName & ".exe|" & CurrentRepositoyUrl & "|ServerManifest.xml|" & p_LoggedUser
             Dim w() As String = Split(par, "|")
@@ -130,7 +129,6 @@ Partial Public Class UpdatesFrm
                     Dim fVers As String = xElement.Attributes.GetNamedItem("version").Value
                     Dim fMod As String = xElement.Attributes.GetNamedItem("lastmodified").Value
 
-                    Dim pathFrozen As String = Application.StartupPath & "\" & Now.TimeOfDay.TotalMilliseconds
                     Dim flgUpdate As Boolean = False
                     Dim filePath As String = (Path & NodeRoot.LocalName & "\").Replace("INSTALLDIR", Application.StartupPath) & fName
                     Dim fDate As Date = CDate(fMod)
